@@ -84,11 +84,11 @@ Public Class frmUsers
         loadLw()
     End Sub
 
-    Private Sub AddAccount(ByVal AccountsFile As String, Optional ByVal Account As String = "", Optional ByVal AccPassword As String = "")
-        If Trim(txtAccount.Text) <> "" Then
+    Private Sub AddAccount(ByVal AccountsFile As String, Optional ByVal Account As String = Nothing, Optional ByVal AccPassword As String = Nothing)
+        If Account Is Nothing Then
             Account = Trim(txtAccount.Text)
         End If
-        If Trim(txtPassword.Text) <> "" Then
+        If AccPassword Is Nothing Then
             AccPassword = Trim(txtPassword.Text)
         End If
         Dim stream As StreamWriter = File.AppendText(AccountsFile)

@@ -77,9 +77,13 @@ Module skype
                 Application.DoEvents()
                 StartSkype(acc, pass, nAccount)
 
-                'Wait until Skype starts
-                Do Until Estado = True
+                'Wait until Skype starts, for at most the pause
+                Estado = False
+                Dim waited As Integer = 0
+                Do Until Estado = True Or waited >= skype.sPause
                     Estado = IsProcessRunning(skype.PID)
+                    Thread.Sleep(100)
+                    waited += 100
                 Loop
 
                 nAccount += 1
@@ -95,9 +99,9 @@ Module skype
         fName = "C:\Program Files (x86)\Skype\Phone\Skype.exe"
 
         If nAccount = 0 Then
-            fArguments = "/username:" & Account & " /password:" & AccPass & " /nosplah /minimized"
+            fArguments = "/username:" & Account & " /password:" & AccPass & " /nosplash /minimized"
         Else
-            fArguments = "/Secondary /username:" & Account & " /password:" & AccPass & " /nosplah /minimized"
+            fArguments = "/Secondary /username:" & Account & " /password:" & AccPass & " /nosplash /minimized"
         End If
 
 

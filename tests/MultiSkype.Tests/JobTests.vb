@@ -100,6 +100,8 @@ Public Class JobTests
         WriteAccounts("alice", "bob", "carol")
         Dim users = ShownUsers()
         users.lvwAccounts.Items(1).Selected = True
+        users.txtAccount.Text = "typed"
+        users.txtPassword.Text = "typed"
         users.btnDelete.PerformClick()
         Assert.Equal({"alice;" & skype.EncodePass("pw-alice"), "carol;" & skype.EncodePass("pw-carol")}, File.ReadAllLines(skype.AccFile()))
         Assert.Equal(2, users.lvwAccounts.Items.Count)
@@ -148,6 +150,25 @@ Public Class JobTests
         skype.KillSkypes()
         Assert.Equal(2, running)
         Assert.Equal({"Signed in alice with password pw-alice", "Signed in bob with password pw-bob as secondary"}, File.ReadAllLines(log))
+    End Sub
+
+    <Fact>
+    Public Sub LaunchEndsWhenSkypeExitsAtOnce()
+        WriteAccounts("alice")
+        File.WriteAllText(skype.pFile(2), "500")
+        Dim client As String = "/Program Files (x86)/Skype/Phone/Skype.exe"
+        File.Move(client, client & ".stand-in")
+        Try
+            File.Copy("/bin/true", client)
+            Using program = Process.Start("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MultiSkype.exe"))
+                Dim ended As Boolean = program.WaitForExit(60000)
+                If Not ended Then program.Kill()
+                Assert.True(ended)
+            End Using
+        Finally
+            File.Delete(client)
+            File.Move(client & ".stand-in", client)
+        End Try
     End Sub
 
 End Class
