@@ -42,7 +42,7 @@ Module skype
         KillSkypes()
         RunInstances()
 
-        If Not TwoSkypes(nAccount) Then
+        If Not SkypeCountMatches(nAccount) Then
             KillSkypes()
             RunInstances()
         End If
@@ -114,19 +114,19 @@ Module skype
         Skyp.WaitForExit(skype.sPause)
     End Sub
 
-    Public Function IsProcessRunning(ByVal name As String) As Boolean
+    Public Function IsProcessRunning(ByVal processId As String) As Boolean
         Dim cProcesses As Process() = Process.GetProcesses
 
         For Each cProcess As Process In cProcesses
 
-            If cProcess.Id.ToString = name Then
+            If cProcess.Id.ToString = processId Then
                 Return True
             End If
         Next
         Return False
     End Function
 
-    Public Function TwoSkypes(ByVal nAccount As Integer) As Boolean
+    Public Function SkypeCountMatches(ByVal nAccount As Integer) As Boolean
         frmInfo.lblInfo.Text = "Checking Skype Instances"
         Dim nCount As Integer = 0
 
