@@ -49,7 +49,6 @@ Public Class frmUsers
         Dim strName As String
         Dim strPass As String
         Dim newItem As ListViewItem
-        Dim aux As String
 
         Dim nitm As Integer = 0
         Dim item As String
@@ -57,8 +56,7 @@ Public Class frmUsers
         strName = ""
         strPass = ""
         For Each entry As String In skype.getSkypeAccounts
-            aux = entry
-            itmA = Split(aux, ";")
+            itmA = Split(entry, ";")
             nitm = 0
             For Each item In itmA
                 If nitm = 0 Then
@@ -116,7 +114,6 @@ Public Class frmUsers
         Dim itmA As System.Array
         Dim strName As String
         Dim strPass As String
-        Dim aux As String
         Dim newFile As String
         Dim newName As String
         Dim nitm As Integer = 0
@@ -127,8 +124,7 @@ Public Class frmUsers
         newName = ""
 
         For Each entry As String In skype.getSkypeAccounts
-            aux = entry
-            itmA = Split(aux, ";")
+            itmA = Split(entry, ";")
             nitm = 0
             For Each item In itmA
                 If nitm = 0 Then
@@ -179,7 +175,7 @@ Public Class frmUsers
 
     Private Sub StorePause(ByVal newPause As Int32)
         Dim pauseFile As StreamWriter = File.AppendText(skype.pFile(2))
-        pauseFile.WriteLine(CStr(newPause))
+        pauseFile.WriteLine(newPause)
         pauseFile.Flush()
         pauseFile.Close()
     End Sub

@@ -240,9 +240,7 @@ Module skype
 
     Public Function EncodePass(ByVal AccPass As String) As String
         Dim cripto As New Simple3Des(CypherPassword)
-        Dim encrypted As String = cripto.EncryptData(AccPass)
-
-        Return encrypted
+        Return cripto.EncryptData(AccPass)
     End Function
 
     Public Function DecodePass(ByVal AccPass As String) As String
